@@ -1,0 +1,14 @@
+<%@ Page Language="VB" AutoEventWireup="false" CodeFile="lc.aspx.vb" Inherits="HelpDeskNotificationPage" Theme="bank_theme1" EnableSessionState="true"  enableViewState="false"%>
+
+<!DOCTYPE html PUBLIC "-//W3C//DTD XHTML 1.0 Transitional//EN" "http://www.w3.org/TR/xhtml1/DTD/xhtml1-transitional.dtd">
+
+<html xmlns="http://www.w3.org/1999/xhtml">
+<head runat="server">
+</head>
+<body>
+    
+    <form id="form1" runat="server">
+        
+    </form>
+</body>
+</html>
