@@ -1,4 +1,4 @@
-<%@ Page Language="VB" AutoEventWireup="false" CodeFile="lc.aspx.vb" Inherits="HelpDeskNotificationPage" Theme="bank_theme1" EnableSessionState="true"  enableViewState="false"%>
+<%@ Page Language="VB" AutoEventWireup="false" CodeBehind="lc.aspx.vb" Inherits="HelpDeskNotificationPage" Theme="bank_theme1" EnableSessionState="true"  enableViewState="false"%>
 
 <!DOCTYPE html PUBLIC "-//W3C//DTD XHTML 1.0 Transitional//EN" "http://www.w3.org/TR/xhtml1/DTD/xhtml1-transitional.dtd">
 

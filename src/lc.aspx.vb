@@ -5,7 +5,7 @@ Imports Ad.JsonEx
 Imports Pelravia.Practices.EnterpriseLibrary
 Imports Pelravia.Bank
 
-Partial Class HelpDeskNotificationPage
+Partial Public Class HelpDeskNotificationPage
     Inherits System.Web.UI.Page
     Implements System.Web.SessionState.IRequiresSessionState
 
