@@ -27,7 +27,7 @@ Partial Public Class HelpDeskNotificationPage
     Sub GetNotifications()
         ' True means failure here. It is cleared only after the JSON is built, so any exception
         ' leaves it set and selects ReplyError.
-        Dim bSucceeded As Boolean = True
+        Dim bFailed As Boolean = True
         Dim paramsList As New Dictionary(Of String, Object)
         Dim responseJson As String
         Try
@@ -41,13 +41,13 @@ Partial Public Class HelpDeskNotificationPage
             adOptions.ConnectionInfo = New AdConnectionInfo(SessionHelper.BranchConnectionStringName)
             ds = AdDataAccessComponent.Execute(adOptions)
             responseJson = JsonUtil.ToString(ds)
-            bSucceeded = False
+            bFailed = False
         Catch ex As Exception
             responseJson = ex.Message
         End Try
         ' Replies are sent after the Try because Response.End raises ThreadAbortException, which
         ' the Catch would otherwise turn into an error reply.
-        If bSucceeded Then
+        If bFailed Then
             ReplyError(responseJson)
         Else
             ReplySuccess(responseJson)
@@ -56,7 +56,7 @@ Partial Public Class HelpDeskNotificationPage
 
     Sub GetEvents(ByVal year As Integer, ByVal month As Integer)
         ' Same flag rule as GetNotifications: True selects ReplyError.
-        Dim bSucceeded As Boolean = True
+        Dim bFailed As Boolean = True
         Dim responseJson As String
         Try
             Dim ds As DataSet
@@ -69,11 +69,11 @@ Partial Public Class HelpDeskNotificationPage
             adOptions.ConnectionInfo = New AdConnectionInfo(SessionHelper.BranchConnectionStringName)
             ds = AdDataAccessComponent.Execute(adOptions)
             responseJson = JsonUtil.ToString(ds)
-            bSucceeded = False
+            bFailed = False
         Catch ex As Exception
             responseJson = ex.Message
         End Try
-        If bSucceeded Then
+        If bFailed Then
             ReplyError(responseJson)
         Else
             ReplySuccess(responseJson)
